@@ -170,7 +170,7 @@ Public Class Form1Tests
         Open()
         Scan("OPR'901£")
         form.TextBoxQuant.Text = ""
-        TypeQuantity("a0307x9")
+        TypeQuantity("a0A3079")
         Assert.AreEqual("307", form.TextBoxQuant.Text)
         Dim backspace As New KeyPressEventArgs(ChrW(8))
         Raise(form.TextBoxQuant, "OnKeyPress", backspace)
