@@ -1,8 +1,8 @@
 ' SQL Server stand-in for IxsaLix: a stub, not SQL Server. It listens on loopback and speaks the
 ' part of the TDS protocol that System.Data.SqlClient uses: PRELOGIN (no encryption), LOGIN7
-' (any user is let in), SQL batch, and RPC sp_executesql with NVARCHAR parameters. It does no SQL
-' of its own: each statement's text and parameters go as they are to SQLite (Microsoft.Data.Sqlite),
-' whose database file is attached as "dbo", so that dbo.REWORK_ELIO and REWORK_ELIO both resolve.
+' (any user is let in), SQL batch, and RPC sp_executesql with NVARCHAR parameters. It rewrites no
+' SQL: each statement's text and parameters go as they are to SQLite (Microsoft.Data.Sqlite), whose
+' database file is attached as "dbo", so that dbo.REWORK_ELIO and REWORK_ELIO both resolve.
 ' A new file gets its tables from the schema file.
 ' Usage: SqlServerStub <port> <database file> <schema file>
 Module Program
@@ -56,8 +56,9 @@ Module Program
                     message = ReadMessage(stream, type)
                 End While
             End Using
-        Catch ex As IOException
-            ' The client went away.
+        Catch ex As Exception
+            ' The client went away, or sent what the stand-in does not speak: only its session ends.
+            Console.Error.WriteLine(ex.Message)
         End Try
     End Sub
 

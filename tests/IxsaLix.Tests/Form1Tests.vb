@@ -136,7 +136,6 @@ Public Class Form1Tests
 
     <Test> Public Sub Scans_IncompleteUnknownOrLoggedOut()
         Open()
-        form.TextBoxDataEnty.Text = "OPR'101"
         Assert.AreEqual("", Scan("OPR'101"))
         Assert.AreEqual({"", "OPR'101"}, {form.TextBoxCodOpr.Text, form.TextBoxDataEnty.Text})
         Assert.AreEqual("Eseguire Login Operatore", Scan("ASS'1£"))
