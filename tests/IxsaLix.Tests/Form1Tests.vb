@@ -10,9 +10,14 @@ Public Class Form1Tests
 
     <SetUp> Public Sub CreateForm()
         SetClock("2026-12-15 10:00:00")
+        NewForm()
+        form.ExecuteQuery("DELETE FROM REWORK_ELIO")
+    End Sub
+
+    ''' <summary>The shift timer is stopped: the tests raise its Tick themselves.</summary>
+    Sub NewForm()
         form = New Form1()
         form.TimerStShift.Enabled = False
-        form.ExecuteQuery("DELETE FROM REWORK_ELIO")
     End Sub
 
     <TearDown> Public Sub CloseForm()
@@ -237,8 +242,7 @@ Public Class Form1Tests
                            ({"2026-12-15 21:59:59", "4", "3"}), ({"2026-12-15 22:00:00", "5", "4"}),
                            ({"2026-12-16 00:30:00", "5", "4"})}
             form.Dispose()
-            form = New Form1()
-            form.TimerStShift.Enabled = False
+            NewForm()
             SetClock(shift(0))
             Open()
             Assert.AreEqual({shift(1), shift(2)}, {form.DataGridViewDiffPart.Rows(0).Cells(0).Value.ToString(),
