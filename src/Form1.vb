@@ -114,8 +114,12 @@ Public Class Form1
             If denty = "OPR'" Then
                 varoperator = Replace(TextBoxDataEnty.Text, "OPR'", "")
                 varoperator = Replace(varoperator, "£", "")
-                ' If the part between prefix and "£" is not numeric, CInt throws.
-                varoperator = CInt(varoperator)
+                ' A part between prefix and "£" that CInt can't read counts as code 0.
+                Try
+                    varoperator = CInt(varoperator)
+                Catch
+                    varoperator = 0
+                End Try
 
                 ' Operator codes of 900 and above may edit the quantity; all others are fixed at
                 ' 1.
@@ -130,8 +134,8 @@ Public Class Form1
                 End If
             End If
 
-            ' This runs after the login branch, so an OPR scan with code 0 lands in the logged-out
-            ' message.
+            ' This runs after the login branch, so an OPR scan with code 0, or one that is not a
+            ' number, lands in the logged-out message.
             If varoperator <> 0 Then
                 If denty = "ASS'" Or denty = "HEL'" Or denty = "MOD'" Or denty = "DIF'" Or denty = "OPR'" Then
                     If denty = "OPR'" Then
@@ -216,8 +220,11 @@ Public Class Form1
 
         Dim Command As New SqlClient.SqlCommand(query, connection)
         connection.Open()
-        Command.ExecuteNonQuery()
-        connection.Close()
+        Try
+            Command.ExecuteNonQuery()
+        Finally
+            connection.Close()
+        End Try
 
     End Sub
 
@@ -229,8 +236,11 @@ Public Class Form1
             Command.Parameters.AddWithValue("@p" & p, Convert.ToString(values(p)))
         Next
         connection.Open()
-        Command.ExecuteNonQuery()
-        connection.Close()
+        Try
+            Command.ExecuteNonQuery()
+        Finally
+            connection.Close()
+        End Try
 
     End Sub
 

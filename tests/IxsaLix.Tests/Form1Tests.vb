@@ -146,6 +146,7 @@ Public Class Form1Tests
         Assert.AreEqual("Eseguire Login Operatore", Scan("ASS'1£"))
         Assert.AreEqual({"", ""}, {form.TextBoxLinAssy.Text, form.TextBoxDataEnty.Text})
         Assert.AreEqual("Eseguire Login Operatore", Scan("OPR'0£"))
+        Assert.AreEqual("Eseguire Login Operatore", Scan("OPR'1O1£"))
 
         Scan("OPR'101£")
         Assert.AreEqual("Barcode non riconosciuto!", Scan("XYZ'1£"))
@@ -256,8 +257,10 @@ Public Class Form1Tests
         Assert.AreEqual("3 Graffio, 2 Perdita elio, 1 Saldatura difettosa, 0 ", Counts(form.DataGridViewDiffPart))
     End Sub
 
-    <Test> Public Sub ExecuteQuery_RunsAStatementWithOrWithoutValues()
+    <Test> Public Sub ExecuteQuery_RunsAStatementWithOrWithoutValues_AfterOneFailed()
+        Assert.Throws(Of SqlClient.SqlException)(Sub() form.ExecuteQuery("DELETE FROM NO_TABLE"))
         form.ExecuteQuery("INSERT INTO REWORK_ELIO (Data, Turno, Cod_Dif, Transferred) VALUES ('2026-12-15', '1', 2, '0')")
+        Assert.Throws(Of SqlClient.SqlException)(Sub() form.ExecuteQuery("DELETE FROM NO_TABLE WHERE Cod_Dif = @p0", {2}))
         form.ExecuteQuery("UPDATE REWORK_ELIO SET Desc_Dif = @p0, Transferred = @p1 WHERE Cod_Dif = @p2", {"Saldatura difettosa", 1, 2})
         Assert.AreEqual({"2026-12-15||1|||||||2|Saldatura difettosa|1"}, Rows())
     End Sub
