@@ -106,7 +106,7 @@ Public Class Form1
     ''' Bound to KeyUp, so the text is checked after every key. A scan is complete only when its
     ''' last character is "£". The four-character prefix includes the apostrophe.
     ''' </summary>
-    Private Sub TextBoxDataEnty_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBoxDataEnty.KeyUp
+    Private Sub TextBoxDataEnty_KeyUp(sender As Object, e As KeyEventArgs) Handles TextBoxDataEnty.KeyUp
 
         If Microsoft.VisualBasic.Right(TextBoxDataEnty.Text, 1) = "£" Then
             Dim denty
